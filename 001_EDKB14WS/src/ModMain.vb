@@ -70,6 +70,7 @@ Partial Module ModMain
     ''' </summary>
     Public Sub Main()
         Param = New Parameters()
+        If LogData.Columns.Count = 0 Then LogData.Columns.AddRange({New DataColumn("Zeit"), New DataColumn("Partnernr"), New DataColumn("Kundennr"), New DataColumn("BLKunde")})
         LogData.Rows.Clear()
         LogData.AcceptChanges()
         If In_Runtime() = False Then Exit Sub
@@ -979,6 +980,8 @@ Partial Module ModMain
             insert_Textfield()
             objword.ActiveWindow.ActivePane.View.SeekView = Word.WdSeekView.wdSeekMainDocument
         Next i
+    End Sub
+    Private Sub insert_Textfield()
     End Sub
 
 

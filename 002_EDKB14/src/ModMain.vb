@@ -61,6 +61,7 @@ Partial Module ModMain
         Param = New Parameters
         ' LogData is cleared only here, so every journal CSV of the run holds all rows since the
         ' start.
+        If LogData.Columns.Count = 0 Then LogData.Columns.AddRange({New DataColumn("Zeit"), New DataColumn("Partnernr"), New DataColumn("Kundennr"), New DataColumn("BLKunde")})
         LogData.Rows.Clear()
         LogData.AcceptChanges()
 

@@ -3,7 +3,7 @@ Imports System.Data.SqlTypes
 Imports EDKB14WS.edokadb
 Namespace edokadb
 Public Class clsMyKey_Tabelle
-    Inherits EDKB14WS.edokadb.clsKey_tabelle
+    Inherits clsKey_tabelle
 
 
     Public Function get_dbkey(ByVal Tablename As String) As Long

@@ -5,7 +5,7 @@ Namespace edokaDB
 ''' SelectAll only returns rows.
 ''' </summary>
 Public Class clsOffice_Vorlage_Datei
-    Inherits EDKB14WS.edokaDB.clsDBInteractionBase
+    Inherits clsDBInteractionBase
 
     ''' <summary>
     ''' Default SqlTypes values are Null. Any member not set or loaded before Insert or Update is
