@@ -1,5 +1,6 @@
 ' Stand-in for System.Data.OracleClient and the Avaloq Oracle server, which can't be had here.
-' The connection string names a plain address book (Data Source=path): one line per container,
+' The connection string names a plain address book (Data Source=path, relative to the program's
+' folder): one line per container,
 ' tab-separated, the container id first and then its address lines. A connection keeps its
 ' session: open_session opens it, GET_MAIL_ADDR selects the container, get_addr returns that
 ' container's address lines separated by LF (empty for an unknown container).
@@ -69,7 +70,8 @@ Namespace System.Data.OracleClient
             Dim datei As Object = Nothing
             If Not b.TryGetValue("Data Source", datei) Then Throw New InvalidOperationException("Data Source fehlt im Verbindungsstring.")
             Adressbuch = New Dictionary(Of String, String())
-            For Each zeile As String In IO.File.ReadAllLines(CStr(datei))
+            ' Ein relativer Pfad gilt ab dem Ordner des Programms
+            For Each zeile As String In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, CStr(datei)))
                 Dim felder() As String = zeile.Split(ControlChars.Tab)
                 If felder(0).Trim() <> "" Then Adressbuch(felder(0).Trim()) = felder.Skip(1).ToArray()
             Next
