@@ -330,8 +330,9 @@ Namespace Microsoft.Office.Interop.Word
             Dim ordner As String = "/"
             For i As Integer = 1 To teile.Length - 2
                 Dim gefunden As String = Nothing
+                Dim teil As String = teile(i)
                 If Directory.Exists(ordner) Then
-                    gefunden = Directory.GetDirectories(ordner).FirstOrDefault(Function(d) String.Equals(System.IO.Path.GetFileName(d), teile(i), StringComparison.OrdinalIgnoreCase))
+                    gefunden = Directory.GetDirectories(ordner).FirstOrDefault(Function(d) String.Equals(System.IO.Path.GetFileName(d), teil, StringComparison.OrdinalIgnoreCase))
                 End If
                 ordner = If(gefunden, System.IO.Path.Combine(ordner, teile(i)))
             Next
