@@ -298,7 +298,7 @@ Namespace Microsoft.Office.Interop.Word
             If Not CBool(If(PrintToFile, False)) Then Throw New NotSupportedException("Nur Druck in Datei")
             Dim ps As New StringBuilder
             ps.Append("%!PS-Adobe-3.0" & vbLf)
-            ps.Append("/F /Helvetica findfont dup length dict begin {1 index /FID ne {def} {pop pop} ifelse} forall /Encoding ISOLatin1Encoding def currentdict end definefont pop" & vbLf)
+            ps.Append("/F /Helvetica findfont dup length dict begin {1 index /FID ne {def} {pop pop} ifelse} forall /Encoding ISOLatin1Encoding 256 array copy dup 45 /hyphen put def currentdict end definefont pop" & vbLf)
             Dim nr As Integer = 0
             For Each seite As String()() In Seiten()
                 nr += 1
