@@ -3,5 +3,6 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-bash stubs/SqlServer/start.sh
+bash stubs/SqlServer/start.sh stop
+bash stubs/SqlServer/start.sh neu
 dotnet test tests/EDKB14.Tests/EDKB14.Tests.vbproj

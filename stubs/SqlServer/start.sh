@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Starts what stands in for SQL Server: PostgreSQL (Debian; not as root, data in a folder of its
 # own), loaded with db/edoka.sql and db/beispiel.sql on first start, and the TDS stand-in on
-# 127.0.0.1:$EDKB14_SQLPORT. "start.sh stop" stops both.
+# 127.0.0.1:$EDKB14_SQLPORT. "start.sh stop" stops both; "start.sh neu" loads the database afresh.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../.." && pwd)
@@ -23,6 +23,9 @@ if [ ! -f "$data/pg/PG_VERSION" ]; then
 fi
 if ! als_pg "$pgbin/pg_ctl" -D "$data/pg" status >/dev/null 2>&1; then
   als_pg "$pgbin/pg_ctl" -D "$data/pg" -o "-k $data/pg -c listen_addresses=''" -l "$data/pg/server.log" -w start >/dev/null
+fi
+if [ "${1:-}" = neu ]; then
+  psql -h "$data/pg" -U edoka -d postgres -qc "drop database if exists edoka" 2>/dev/null
 fi
 if ! psql -h "$data/pg" -U edoka -d postgres -tAc "select 1 from pg_database where datname='edoka'" | grep -q 1; then
   psql -h "$data/pg" -U edoka -d postgres -qc "create database edoka"
