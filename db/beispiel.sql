@@ -1,7 +1,7 @@
 -- Beispieldaten fuer die Laeufe aus dem README: zwei Kunden (4712 banklagernd), der
 -- Dokumenttyp 1 mit seiner Briefvorlage (WordprocessingML) und deren Felder.
 INSERT INTO partner VALUES (4711, 'Muster', 'Max'), (4712, 'Beispiel', 'Erika');
-INSERT INTO vv VALUES (1, 4711, '123456789012'), (2, 4712, '000123456789013');
+INSERT INTO vv VALUES (1, 4711, '123456789012'), (2, 4712, '000123456789');
 INSERT INTO blkunde VALUES (4712);
 INSERT INTO office_vorlage (office_vorlagenr, bezeichnung, kopfzeile_generieren)
     VALUES (1, 'Begleitbrief Steuerreporting', true);

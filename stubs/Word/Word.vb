@@ -144,7 +144,8 @@ Namespace Microsoft.Office.Interop.Word
         End Function
 
         Public Sub Add(ByVal Name As String, Optional ByVal Range As Object = Nothing)
-            m_doc.Textmarken(Name) = m_doc.App.Selection.Position
+            Dim bereich As Range = If(TryCast(Range, Range), m_doc.App.Selection.Range)
+            m_doc.Textmarken(Name) = bereich.Position
         End Sub
     End Class
 

@@ -73,7 +73,7 @@ Public Class Lauf
     Public ReadOnly Teil As String
     Public ReadOnly Ordner As String
     Public ReadOnly Bin As String
-    Public ReadOnly Start As DateTime = Now.AddSeconds(-1)
+    Public ReadOnly Start As DateTime = Now
     Public Ausgabe As String = ""
     Private m_distiller As Process
 
@@ -139,12 +139,18 @@ Public Class Lauf
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Process.Start(psi).WaitForExit()
         Dim bis As DateTime = Now.AddMinutes(5)
-        While Tabelle("select count(*) from journaleintrag where eintrag = 'Ende EDKB14' and datumzeit >= @p0", Start).Rows(0)(0) = 0 AndAlso Now < bis
-            Threading.Thread.Sleep(1000)
+        While Not File.Exists(Lokal(Ordner & "service.lock")) AndAlso Now < bis
+            Threading.Thread.Sleep(200)
         End While
-        DistillerStoppen()
         Dim pid As Integer = CInt(File.ReadAllText(Lokal(Ordner & "service.lock")).Trim())
-        Process.Start("kill", "-TERM " & pid).WaitForExit()
+        Try
+            While Tabelle("select count(*) from journaleintrag where eintrag = 'Ende EDKB14' and datumzeit >= @p0", Start).Rows(0)(0) = 0 AndAlso Now < bis
+                Threading.Thread.Sleep(1000)
+            End While
+        Finally
+            DistillerStoppen()
+            Process.Start("kill", "-TERM " & pid).WaitForExit()
+        End Try
         Dim ende As DateTime = Now.AddSeconds(20)
         While Directory.Exists("/proc/" & pid) AndAlso Now < ende
             Threading.Thread.Sleep(200)
