@@ -59,9 +59,9 @@ Partial Module ModMain
     Public Sub Main()
 
         Param = New Parameters
+        If LogData.Columns.Count = 0 Then LogData.Columns.AddRange({New DataColumn("Zeit"), New DataColumn("Partnernr"), New DataColumn("Kundennr"), New DataColumn("BLKunde")})
         ' LogData is cleared only here, so every journal CSV of the run holds all rows since the
         ' start.
-        If LogData.Columns.Count = 0 Then LogData.Columns.AddRange({New DataColumn("Zeit"), New DataColumn("Partnernr"), New DataColumn("Kundennr"), New DataColumn("BLKunde")})
         LogData.Rows.Clear()
         LogData.AcceptChanges()
 
