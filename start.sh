@@ -32,6 +32,6 @@ fi
 if [ "$teil" = 002 ]; then
   cd "$bin" && mono "$exe"
 else
-  mono-service -l:"$arbeit/service.lock" -d:"$PWD/$bin" "$bin/$exe"
+  mono-service -l:"$arbeit/service.lock" -d:"$PWD/$bin" "$PWD/$bin/$exe"
   echo "EDKB14WS läuft (PID $(sleep 1; cat "$arbeit/service.lock")); stoppen mit: bash start.sh 001 stop"
 fi
