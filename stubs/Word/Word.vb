@@ -225,19 +225,24 @@ Namespace Microsoft.Office.Interop.Word
             Select Case pos.Story
                 Case WdSeekView.wdSeekMainDocument
                     Dim zeilen() As String = text.Replace(vbCrLf, vbCr).Replace(vbLf, vbCr).Split(CChar(vbCr))
-                    Dim absatz As String = Absaetze(pos.Absatz)
-                    Dim rest As String = absatz.Substring(pos.Zeichen)
-                    Absaetze(pos.Absatz) = absatz.Substring(0, pos.Zeichen) & zeilen(0)
+                    Dim absatzNr As Integer = pos.Absatz, zeichen As Integer = pos.Zeichen
+                    Dim absatz As String = Absaetze(absatzNr)
+                    Dim rest As String = absatz.Substring(zeichen)
+                    Absaetze(absatzNr) = absatz.Substring(0, zeichen) & zeilen(0)
                     For i As Integer = 1 To zeilen.Length - 1
-                        Absaetze.Insert(pos.Absatz + i, zeilen(i))
+                        Absaetze.Insert(absatzNr + i, zeilen(i))
                     Next
                     pos.Absatz += zeilen.Length - 1
                     pos.Zeichen = Absaetze(pos.Absatz).Length
                     Absaetze(pos.Absatz) &= rest
-                    ' Textmarken hinter der Einfuegestelle ruecken mit
+                    ' Textmarken hinter der Einfuegestelle ruecken mit; eine an der Stelle selbst bleibt
                     For Each tm As Position In Textmarken.Values
-                        If tm.Story = WdSeekView.wdSeekMainDocument AndAlso tm IsNot pos AndAlso tm.Absatz > pos.Absatz - (zeilen.Length - 1) Then
+                        If tm.Story <> WdSeekView.wdSeekMainDocument Then Continue For
+                        If tm.Absatz > absatzNr Then
                             tm.Absatz += zeilen.Length - 1
+                        ElseIf tm.Absatz = absatzNr AndAlso tm.Zeichen > zeichen Then
+                            tm.Zeichen = pos.Zeichen + tm.Zeichen - zeichen
+                            tm.Absatz = pos.Absatz
                         End If
                     Next
                 Case Else
