@@ -5,4 +5,9 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 bash stubs/SqlServer/start.sh stop
 bash stubs/SqlServer/start.sh neu
-dotnet test tests/EDKB14.Tests/EDKB14.Tests.vbproj
+ausgabe=$(mktemp)
+rc=0
+dotnet test tests/EDKB14.Tests/EDKB14.Tests.vbproj | tee "$ausgabe" || rc=$?
+zeile=$(grep -E "Failed: +[0-9]+, Passed: +[0-9]+" "$ausgabe" | tail -1 || true)
+[ -n "$zeile" ] && echo "$(sed -E 's/.*Passed: +([0-9]+).*/\1/' <<<"$zeile") passed, $(sed -E 's/.*Failed: +([0-9]+).*/\1/' <<<"$zeile") failed"
+exit $rc
