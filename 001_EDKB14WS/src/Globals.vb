@@ -56,7 +56,7 @@ Module Globals
 				Return True
 			End If
 		End If
-		Return True
+		Return False
 
 	End Function
 

@@ -70,6 +70,9 @@ Partial Module ModMain
     ''' </summary>
     Public Sub Main()
         Param = New Parameters()
+        ' The run time window of In_Runtime: from Startzeit for RunTimeInStd hours.
+        Startzeit = CDate(Param.Startzeit)
+        Endzeit = Startzeit.AddHours(CDbl(Param.Laufzeit))
         If LogData.Columns.Count = 0 Then LogData.Columns.AddRange({New DataColumn("Zeit"), New DataColumn("Partnernr"), New DataColumn("Kundennr"), New DataColumn("BLKunde")})
         LogData.Rows.Clear()
         LogData.AcceptChanges()
@@ -122,6 +125,8 @@ Partial Module ModMain
             Dim dataadapt1 As New SqlDataAdapter(selectstring, Param.connectionstring_Journale)
             Dim mycommandbuild As New SqlCommandBuilder(dataadapt1)
             Extract_CSV(LogData, LogFileOK & ".CSV")
+            ' Each round's CSV holds that round's rows only.
+            LogData.Rows.Clear()
             Dim omydata As Object
             Dim onokdata As Object
             Dim obl As Object
@@ -130,7 +135,7 @@ Partial Module ModMain
             Try
                 If System.IO.File.Exists(LogFileOK) Then
                     Dim sr1 As New System.IO.FileStream(LogFileOK & ".CSV", IO.FileMode.Open, IO.FileAccess.Read)
-                    Dim myByteArray(sr1.Length) As Byte
+                    Dim myByteArray(sr1.Length - 1) As Byte
                     sr1.Read(myByteArray, 0, sr1.Length)
                     sr1.Close()
                     omydata = myByteArray
@@ -144,7 +149,7 @@ Partial Module ModMain
             End Try
             If System.IO.File.Exists(LogFileNOK) Then
                 Dim sr1 As New System.IO.FileStream(LogFileNOK, IO.FileMode.Open, IO.FileAccess.Read)
-                Dim myByteArray(sr1.Length) As Byte
+                Dim myByteArray(sr1.Length - 1) As Byte
                 sr1.Read(myByteArray, 0, sr1.Length)
                 sr1.Close()
                 onokdata = myByteArray
@@ -154,7 +159,7 @@ Partial Module ModMain
             End If
             If System.IO.File.Exists(BLStapel) Then
                 Dim sr1 As New System.IO.FileStream(BLStapel, IO.FileMode.Open, IO.FileAccess.Read)
-                Dim myByteArray(sr1.Length) As Byte
+                Dim myByteArray(sr1.Length - 1) As Byte
                 sr1.Read(myByteArray, 0, sr1.Length)
                 sr1.Close()
                 obl = myByteArray
@@ -222,8 +227,8 @@ Partial Module ModMain
     End Sub
     ''' <summary>
     ''' Handles one batch in a single Word instance. The first file whose client can't be resolved
-    ''' ends the batch at once: Word is closed and Save_Journal is not reached for that round, and
-    ''' Main's next scan goes on with the remaining files.
+    ''' ends the batch at once: Word is closed, Save_Journal stores that round, and Main's next scan
+    ''' goes on with the remaining files.
     ''' </summary>
     Private Function Check_Files()
         Dim di As New IO.DirectoryInfo(Param.DSRDir)
@@ -265,6 +270,7 @@ Partial Module ModMain
                     wait(3)
                 Catch
                 End Try
+                Save_Journal()
                 Exit Function
             Else
                 doccount += 1
@@ -405,7 +411,8 @@ Partial Module ModMain
         LogEntry.Writelog(Log.Logtype.OK, "Anzahl generierte Dokumente: " & doccount.ToString)
 
 
-        ' Runs once per completed round and stores that round's logs and bank-held stack.
+        ' Runs once per round, as does the early end above, and stores that round's logs and
+        ' bank-held stack.
         Save_Journal()
     End Function
     Private Sub deletefile(ByVal filename As String)
@@ -502,7 +509,8 @@ Partial Module ModMain
     End Function
     ''' <summary>
     ''' Cover letter first, then the DSR, into PDFMergeddoc. For bank-held clients the result is
-    ''' also appended to the round's stack. An outer exception makes the function return False.
+    ''' also appended to the round's stack. Any exception, also while appending to the stack, makes
+    ''' the function return False.
     ''' </summary>
     Private Function Merge_Doc() As Boolean
         Try
@@ -532,6 +540,7 @@ Partial Module ModMain
                             LogEntry.Writelog(Log.Logtype.Debug, "BL-Trennblatt hinzufügen Ende")
                         Catch ex As Exception
                             LogEntry.Writelog(Log.Logtype.Debug, "BL-Merge-Fehler:" & ex.Message)
+                            Return False
                         End Try
                     Else
                         System.IO.File.Copy(PDFMergeddoc, BLStapel)
@@ -628,9 +637,7 @@ Partial Module ModMain
                             If rw("beginntextmarke") = "TGEDKVornameNameInhaberB" Then kundenname = rw("Inhalt").ToString
                         Next
 
-                        change_XML_Document(filename)
-
-                        open_xml_as_textfile = True
+                        open_xml_as_textfile = change_XML_Document(filename)
                         Exit Function
                     End If
                 End If
@@ -674,7 +681,8 @@ Partial Module ModMain
             Else
                 Return True
             End If
-        Catch
+        Catch ex As Exception
+            Throw New Exception("check_blkunde::" & mycommand.CommandText & "::Error occured." & ex.Message, ex)
         Finally
             mycommand.Dispose()
             dataadapt1.Dispose()
@@ -696,8 +704,10 @@ Partial Module ModMain
             ' TimeStamp still holds the value set before this document's output names are built.
             System.IO.File.Move(filename, filename & "_" & TimeStamp & ".ori")
             System.IO.File.Move(filename & ".tmp", filename)
+            Return True
         Catch
             LogEntry.Writelog(Log.Logtype.Debug, "XML ersetzen Fehlgeschlagen")
+            Return False
         End Try
     End Function
     ''' <summary>
@@ -754,7 +764,7 @@ Partial Module ModMain
             Dim mybytearray() As Byte
             mybytearray = rw(2)
             Dim anzahl As Long
-            anzahl = UBound(mybytearray)
+            anzahl = UBound(mybytearray) + 1
             ' OpenOrCreate does not shorten an existing file, so this relies on the target name
             ' being new for each timestamp.
             Dim mystream As New System.IO.FileStream(Filename, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
@@ -1138,6 +1148,7 @@ Partial Module ModMain
         Dim connection As New OracleConnection
         Dim command As OracleCommand
         Dim dr As OracleDataReader
+        Dim OK As Boolean = True
 
         LogEntry.Writelog(Log.Logtype.Debug, "Connection: " & ApplicationPath() & "avaloqconn.cfg")
         Dim FilInput As IO.StreamReader = IO.File.OpenText(ApplicationPath() & "avaloqconn.cfg")
@@ -1178,6 +1189,7 @@ Partial Module ModMain
             End Try
         Catch ex As Exception
             LogEntry.Writelog(Log.Logtype.Debug, "Open Sesseion Fehler " & ex.Message)
+            OK = False
         End Try
 
 
@@ -1201,6 +1213,7 @@ Partial Module ModMain
 
         Catch ex As Exception
             LogEntry.Writelog(Log.Logtype.Debug, "Fehler QueryStringSetValues" & ex.Message)
+            OK = False
         End Try
 
 
@@ -1217,19 +1230,19 @@ Partial Module ModMain
                 connection.Open()
             End If
             command.ExecuteNonQuery()
-            ' The address comes back as lines split at LF. Fewer than two lines is the only case
-            ' that returns False. Exceptions in any step are logged, and the function goes on to
-            ' return True.
+            ' The address comes back as lines split at LF. Fewer than two lines, like an exception
+            ' in any step, is logged and returns False once the connection is closed.
             OracleAdresse = command.Parameters(0).Value.ToString.Split(vbLf)
 
             LogEntry.Writelog(Log.Logtype.Debug, "Oracleadresse: " & command.Parameters(0).Value.ToString)
             LogEntry.Writelog(Log.Logtype.Debug, "Len Oracleadresse: " & OracleAdresse.Length.ToString)
             If OracleAdresse.Length < 2 Then
                 LogEntry.Writelog(Log.Logtype.Debug, "Oracle-Adresse fehlt: " & OracleReturn)
-                Return False
+                OK = False
             End If
         Catch ex As Exception
             LogEntry.Writelog(Log.Logtype.Debug, "Fehler QueryStringGetValues " & ex.Message)
+            OK = False
         End Try
 
         Try
@@ -1243,7 +1256,7 @@ Partial Module ModMain
         connection = Nothing
         command = Nothing
         LogEntry.Writelog(Log.Logtype.Debug, "Ende GetOracle_Adresse")
-        Return True
+        Return OK
 
 
     End Function

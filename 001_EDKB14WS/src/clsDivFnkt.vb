@@ -26,9 +26,10 @@ Public Class clsDivFnkt
             Console.WriteLine(Message)
             connJournale.OpenConnection()
             clsjournaleintrag.Insert()
-            Call connJournale.CloseConnection(True)
         Catch ex As Exception
             LogEntry.Writelog(Log.Logtype.Debug, ex.Message)
+        Finally
+            Call connJournale.CloseConnection(True)
         End Try
 
     End Sub

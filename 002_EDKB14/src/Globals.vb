@@ -42,8 +42,7 @@ Module Globals
                 Return True
             End If
         End If
-        'Diese Funktion hat immer als Folge True
-        Return True
+        Return False
     End Function
 
     ''' <summary>

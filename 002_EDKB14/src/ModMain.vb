@@ -59,9 +59,11 @@ Partial Module ModMain
     Public Sub Main()
 
         Param = New Parameters
+        ' The run time window of In_Runtime: from Startzeit for RunTimeInStd hours.
+        Startzeit = CDate(Param.Startzeit)
+        Endzeit = Startzeit.AddHours(CDbl(Param.Laufzeit))
         If LogData.Columns.Count = 0 Then LogData.Columns.AddRange({New DataColumn("Zeit"), New DataColumn("Partnernr"), New DataColumn("Kundennr"), New DataColumn("BLKunde")})
-        ' LogData is cleared only here, so every journal CSV of the run holds all rows since the
-        ' start.
+        ' LogData is cleared here and by Save_Journal, so every journal CSV holds its own pass.
         LogData.Rows.Clear()
         LogData.AcceptChanges()
 
@@ -133,6 +135,7 @@ Partial Module ModMain
             Dim da As New SqlDataAdapter(sql_query, Param.connectionstring_Journale)
             Dim cb As New SqlCommandBuilder(da)
             Extract_CSV(LogData, LogFileOK & ".CSV")
+            LogData.Rows.Clear()
 
             Dim ds As New DataSet
             Try
@@ -141,7 +144,7 @@ Partial Module ModMain
                 If File.Exists(LogFileOK) Then
 
                     Dim fsOK As New FileStream(LogFileOK & ".CSV", FileMode.Open, FileAccess.Read)
-                    Dim bytOK(fsOK.Length) As [Byte]
+                    Dim bytOK(fsOK.Length - 1) As [Byte]
                     fsOK.Read(bytOK, 0, fsOK.Length)
                     fsOK.Close()
 
@@ -159,7 +162,7 @@ Partial Module ModMain
 
 
                 Dim fsNOK As New FileStream(LogFileNOK, FileMode.Open, FileAccess.Read)
-                Dim bytNOK(fsNOK.Length) As [Byte]
+                Dim bytNOK(fsNOK.Length - 1) As [Byte]
                 fsNOK.Read(bytNOK, 0, fsNOK.Length)
                 fsNOK.Close()
 
@@ -175,7 +178,7 @@ Partial Module ModMain
 
 
                 Dim fsBL As New FileStream(BLStapel, FileMode.Open, FileAccess.Read)
-                Dim bytBL(fsBL.Length) As [Byte]
+                Dim bytBL(fsBL.Length - 1) As [Byte]
                 fsBL.Read(bytBL, 0, fsBL.Length)
                 fsBL.Close()
 
@@ -306,9 +309,9 @@ Partial Module ModMain
             End If
             
             LogEntry.Writelog(Log.Logtype.Debug, "--------->" & fi.FullName)
-            ' If the customer cannot be resolved, Word is closed and the whole pass ends without
+            ' If the customer cannot be resolved, Word is closed and the whole pass ends after
             ' Save_Journal. The .failed rename keeps the file out of the next scan, and Main
-            ' starts a new pass. The rows already in LogData go into the next journal entry.
+            ' starts a new pass.
             If Not open_xml_as_textfile(fi.FullName) Then
                 ' kundennummer wurde nicht gefunden
                 Call Close_Word()
@@ -318,6 +321,7 @@ Partial Module ModMain
                     wait(3)
                 Catch
                 End Try
+                Save_Journal()
                 Exit Function
 
             End If
@@ -689,9 +693,7 @@ Partial Module ModMain
                     Next
 
                     ' kundenname soweit vorhanden ersetzen
-                    change_XML_Document(filename)
-
-                    Return True
+                    Return change_XML_Document(filename)
 
                 End If
 
@@ -719,8 +721,8 @@ Partial Module ModMain
     End Function
 
     ''' <summary>
-    ''' Any exception leaves the function without a value, which is False, so the customer is then
-    ''' treated as not held at the bank.
+    ''' A failed check, or no value back, throws: the document then fails instead of treating the
+    ''' customer as not held at the bank.
     ''' </summary>
     Private Function check_blkunde(ByVal nrpar00 As Integer) As Boolean
 
@@ -746,6 +748,7 @@ Partial Module ModMain
 
 
         Catch ex As Exception
+            Throw New Exception("check_blkunde::" & cmd.CommandText & "::Error occured." & ex.Message, ex)
         Finally
             cmd.Dispose()
             adapter.Dispose()
@@ -771,12 +774,14 @@ Partial Module ModMain
             objreader.Close()
             objwriter.Close()
             ' The original moves to a ".ori" name and the .tmp file takes its place, so Word later
-            ' opens the version with the name filled in. If this fails, the error is only logged
-            ' and the unchanged file is processed.
+            ' opens the version with the name filled in. If this fails, the error is logged and
+            ' the document fails.
             File.Move(filename, filename & "_" & TimeStamp & ".ori")
             File.Move(filename & ".tmp", filename)
+            Return True
         Catch ex As Exception
             LogEntry.Writelog(Log.Logtype.Debug, "XML ersetzen Fehlgeschlagen")
+            Return False
 
         End Try
 
@@ -835,7 +840,7 @@ Partial Module ModMain
             Dim vorlagedatei() As Byte
 
             vorlagedatei = rowData(2)
-            Dim docsize As Long = UBound(vorlagedatei)
+            Dim docsize As Long = UBound(vorlagedatei) + 1
 
             Dim fs As New FileStream(Filename, FileMode.OpenOrCreate, FileAccess.Write)
 

@@ -19,8 +19,11 @@ Public Class clsDivFnkt
         ' Echoed before the insert, so the message shows even when the database write fails.
         Console.WriteLine(Message)
         Globals.connJournale.OpenConnection()
-        journaleintrag.Insert()
-        Globals.connJournale.CloseConnection(True)
+        Try
+            journaleintrag.Insert()
+        Finally
+            Globals.connJournale.CloseConnection(True)
+        End Try
 
     End Sub
 

@@ -46,6 +46,27 @@ Public Class DatenbankTests
         Assert.StartsWith("OFFEDK000" & Now.Year, erster)
         Assert.Equal(CLng(erster.Substring(13, 8)) + 1, CLng(zweiter.Substring(13, 8)))
         Assert.Equal(EDKB14.ModMain.Pruefziffer(zweiter.Substring(6, 15)).Trim(), zweiter.Substring(21))
+        ' Die Verbindung des Providers bleibt für die folgenden Befehle offen
+        Dim schluessel As New EDKB14.edokadb.clsMyKey_Tabelle With {.cpMainConnectionProvider = EDKB14.Globals.conn}
+        EDKB14.Globals.conn.OpenConnection()
+        schluessel.get_dbkey("dokument")
+        Assert.Equal(ConnectionState.Open, EDKB14.Globals.conn.scoDBConnection.State)
+        EDKB14.Globals.conn.CloseConnection(False)
+    End Sub
+
+    <Fact>
+    Public Sub BL_Prüfung_die_scheitert_lässt_den_Kunden_nicht_als_nicht_banklagernd_durch()
+        Dim pruefung As MethodInfo = GetType(EDKB14.ModMain).GetMethod("check_blkunde", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim pruefung001 As MethodInfo = GetType(EDKB14WS.ModMain).GetMethod("check_blkunde", BindingFlags.NonPublic Or BindingFlags.Static)
+        EDKB14WS.Globals.conn.sConnectionString = Verbindung
+        Assert.True(pruefung.Invoke(Nothing, {5002}))
+        Ausfuehren("ALTER FUNCTION sp_edex_bl_check_blkunde(int) RENAME TO sp_edex_bl_check_blkunde_weg")
+        Try
+            Assert.Throws(Of TargetInvocationException)(Function() pruefung.Invoke(Nothing, {5002}))
+            Assert.Throws(Of TargetInvocationException)(Function() pruefung001.Invoke(Nothing, {5002}))
+        Finally
+            Ausfuehren("ALTER FUNCTION sp_edex_bl_check_blkunde_weg(int) RENAME TO sp_edex_bl_check_blkunde")
+        End Try
     End Sub
 
     <Fact>

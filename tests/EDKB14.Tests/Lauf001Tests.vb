@@ -122,5 +122,21 @@ Public Class Lauf001AbgelehntTests
         Assert.Contains("Oracle-Adresse1:  5004.0000.0004 nicht vorhanden", nok)
         Assert.Contains("Partner: 999999999999 nicht vorhanden", nok)
         Assert.Contains("Fehlerhaft: 2", l.Mail())
+        ' Auch die Durchgänge, die eine abgelehnte Datei beendet, speichern ihre Protokollzeile
+        Assert.Contains("Oracle-Adresse1:  5004.0000.0004 nicht vorhanden", l.ProtokollNOK())
+        Assert.Contains("Partner: 999999999999 nicht vorhanden", l.ProtokollNOK())
+    End Sub
+End Class
+
+Public Class Lauf001OhneAvaloqTests
+
+    <Fact>
+    Public Sub J8_Avaloq_nicht_erreichbar_lässt_das_Dokument_scheitern()
+        Dim l As New Lauf("001-ohne-avaloq", "001", "DoktypeBriefvorlage", "52", "OracleAdresse", "True", "TimerIntervallInMinuten", "1")
+        File.Delete(l.Bin & "avaloq_adressen.txt")
+        l.DSR("a_5001.xml", "5001.0000.0001", "Ertrag DSR-5001")
+        l.Starten001()
+        Assert.Single(l.Dateien("DSR", "a_5001.xml.failed"))
+        Assert.Contains("Oracle-Adresse1:  5001.0000.0001 nicht vorhanden", l.Log("NOK"))
     End Sub
 End Class

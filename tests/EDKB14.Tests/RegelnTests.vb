@@ -32,6 +32,19 @@ Public Class RegelnTests
     End Sub
 
     <Fact>
+    Public Sub In_Runtime_nur_im_Zeitfenster()
+        ' Ein Fenster, das vor einer Stunde endete, dann eines um die Zeit des Tests
+        EDKB14.Globals.Startzeit = Now.AddHours(-3) : EDKB14.Globals.Endzeit = Now.AddHours(-1)
+        EDKB14WS.Globals.Startzeit = EDKB14.Globals.Startzeit : EDKB14WS.Globals.Endzeit = EDKB14.Globals.Endzeit
+        Assert.False(EDKB14.Globals.In_Runtime())
+        Assert.False(EDKB14WS.Globals.In_Runtime())
+        EDKB14.Globals.Startzeit = Now.AddHours(-1) : EDKB14.Globals.Endzeit = Now.AddHours(1)
+        EDKB14WS.Globals.Startzeit = EDKB14.Globals.Startzeit : EDKB14WS.Globals.Endzeit = EDKB14.Globals.Endzeit
+        Assert.True(EDKB14.Globals.In_Runtime())
+        Assert.True(EDKB14WS.Globals.In_Runtime())
+    End Sub
+
+    <Fact>
     Public Sub Log_schreibt_OK_und_NOK_immer_Debug_nur_im_Debugmodus()
         Dim ordner As String = Umgebung.NeuerOrdner("log")
         Dim log As New EDKB14.Log(ordner & "ok.txt", ordner & "nok.txt", ordner & "debug.txt", False)

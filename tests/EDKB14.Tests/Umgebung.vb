@@ -96,6 +96,9 @@ Public Class Lauf
         For Each knoten As XmlNode In xml.DocumentElement.ChildNodes
             knoten.InnerText = knoten.InnerText.Replace("\tmp\edkb14\" & teil & "\", Ordner)
         Next
+        ' Das Zeitfenster von In_Runtime um die Zeit des Laufs
+        xml.DocumentElement.Item("Startzeit").InnerText = Now.AddHours(-1).ToString("HH:mm")
+        xml.DocumentElement.Item("RunTimeInStd").InnerText = "2"
         For i As Integer = 0 To einstellungen.Length - 1 Step 2
             xml.DocumentElement.Item(einstellungen(i)).InnerText = einstellungen(i + 1)
         Next
@@ -174,6 +177,11 @@ Public Class Lauf
     ''' <summary>Die Zeile im Protokoll und die Mail dieses Laufs.</summary>
     Public Function Protokoll() As DataRow
         Return Tabelle("select * from edkb14_protokoll where zeit >= @p0 order by eintragnr", Start).Rows(0)
+    End Function
+
+    ''' <summary>Die NOK-Logs aller Protokollzeilen dieses Laufs, aneinandergehängt.</summary>
+    Public Function ProtokollNOK() As String
+        Return String.Concat(Tabelle("select noklog from edkb14_protokoll where zeit >= @p0 and noklog is not null", Start).Rows.Cast(Of DataRow)().Select(Function(r) Text.Encoding.UTF8.GetString(CType(r(0), Byte()))))
     End Function
 
     Public Function Mail() As String

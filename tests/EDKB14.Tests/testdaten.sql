@@ -1,5 +1,6 @@
 -- Eigene Daten der Tests: Kunden 5001-5004 (5002, 5003 banklagernd), Dokumenttyp 50 ohne
--- Vorlagendatei, 51 nur mit Office-2010-Vorlage, 52 mit einem zweiseitigen Testbrief.
+-- Vorlagendatei, 51 nur mit Office-2010-Vorlage, 52 mit einem zweiseitigen Testbrief (ohne
+-- Zeilenumbruch am Ende: auch das letzte Byte der Vorlage zählt).
 INSERT INTO partner VALUES (5001, 'Eins', 'Anna'), (5002, 'Zwei', 'Bruno'), (5003, 'Drei', 'Carla'), (5004, 'Vier', 'Dora') ON CONFLICT DO NOTHING;
 INSERT INTO vv VALUES (5001, 5001, '500100000001'), (5002, 5002, '500200000002'), (5003, 5003, '500300000003'), (5004, 5004, '500400000004') ON CONFLICT DO NOTHING;
 INSERT INTO blkunde VALUES (5002), (5003) ON CONFLICT DO NOTHING;
@@ -11,7 +12,7 @@ INSERT INTO office_vorlage_datei VALUES (52, 52, convert_to(
     '<w:p><aml:annotation w:type="Word.Bookmark.Start" w:name="TGEDKAdresseB"/></w:p>' || chr(10) ||
     '<w:p><w:r><w:t>Testbrief für </w:t></w:r><aml:annotation w:type="Word.Bookmark.Start" w:name="TGEDKVornameNameInhaberB"/></w:p>' || chr(10) ||
     (SELECT string_agg('<w:p><w:r><w:t>Zeile ' || g || '</w:t></w:r></w:p>', chr(10)) FROM generate_series(1, 45) g) || chr(10) ||
-    '</w:body></w:wordDocument>' || chr(10), 'UTF8'), 'Testbrief.doc') ON CONFLICT DO NOTHING;
+    '</w:body></w:wordDocument>', 'UTF8'), 'Testbrief.doc') ON CONFLICT DO NOTHING;
 INSERT INTO office2010_vorlage_datei VALUES (51, 51, convert_to(
     '<?xml version="1.0" encoding="UTF-8"?>' || chr(10) ||
     '<w:wordDocument xmlns:w="http://schemas.microsoft.com/office/word/2003/wordml" xmlns:aml="http://schemas.microsoft.com/aml/2001/core"><w:body>' || chr(10) ||

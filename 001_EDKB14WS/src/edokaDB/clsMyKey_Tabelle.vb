@@ -48,7 +48,8 @@ Public Class clsMyKey_Tabelle
             lRet = cmdObj.Parameters("@dbkey").Value
 
             m_iErrorCode = CType(cmdObj.Parameters("@iErrorCode").Value, SqlInt32)
-            cmdObj.Connection.Close()
+            ' The provider's connection, and its pending transaction, stay with the provider.
+            If m_bMainConnectionIsCreatedLocal Then cmdObj.Connection.Close()
 
             If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
                 Throw New System.Exception("Stored Procedure 'sp_get_dbkey' reported the ErrorCode: " _
