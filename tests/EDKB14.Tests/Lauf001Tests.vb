@@ -123,8 +123,9 @@ Public Class Lauf001AbgelehntTests
         Assert.Contains("Partner: 999999999999 nicht vorhanden", nok)
         Assert.Contains("Fehlerhaft: 2", l.Mail())
         ' Auch die Durchgänge, die eine abgelehnte Datei beendet, speichern ihre Protokollzeile
-        Assert.Contains("Oracle-Adresse1:  5004.0000.0004 nicht vorhanden", l.ProtokollNOK())
-        Assert.Contains("Partner: 999999999999 nicht vorhanden", l.ProtokollNOK())
+        Dim gespeichert As String = l.ProtokollNOK()
+        Assert.Contains("Oracle-Adresse1:  5004.0000.0004 nicht vorhanden", gespeichert)
+        Assert.Contains("Partner: 999999999999 nicht vorhanden", gespeichert)
     End Sub
 End Class
 

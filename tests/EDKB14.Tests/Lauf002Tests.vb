@@ -128,8 +128,9 @@ Public Class Lauf002EinzelTests
         Assert.Contains("b_ohne.xml Kundennummer nicht gefunden.", nok)
         Assert.Contains("Fehlerhaft: 2", l.Mail())
         ' Auch der Durchgang, den eine abgelehnte Datei beendet, speichert seine Protokollzeile
-        Assert.Contains("Partner: 999999999999 nicht vorhanden", l.ProtokollNOK())
-        Assert.Contains("b_ohne.xml Kundennummer nicht gefunden.", l.ProtokollNOK())
+        Dim gespeichert As String = l.ProtokollNOK()
+        Assert.Contains("Partner: 999999999999 nicht vorhanden", gespeichert)
+        Assert.Contains("b_ohne.xml Kundennummer nicht gefunden.", gespeichert)
     End Sub
 
     <Fact>
