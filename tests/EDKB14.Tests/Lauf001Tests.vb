@@ -28,14 +28,14 @@ Public Class Lauf001Tests
     End Sub
 
     <Fact>
-    Public Sub J10_Dienst_läuft_im_Intervall_und_stoppt()
+    Public Sub Dienst_läuft_im_Intervall_und_stoppt()
         Assert.Equal(3, l.Dateien("DSR", "*.xml.done").Length)
         Assert.True(f.Gestoppt)
         Assert.False(File.Exists(Lokal(l.Ordner & "service.lock")))
     End Sub
 
     <Fact>
-    Public Sub J1_J8_Brief_mit_Avaloq_Adresse_plus_DSR_mit_Index()
+    Public Sub Brief_mit_Avaloq_Adresse_plus_DSR_mit_Index()
         Dim pdf As String = l.Dateien("EDKB08", "5001_*_Merged.pdf").Single()
         Dim seiten() As String = PdfSeiten(pdf)
         Assert.Equal(3, seiten.Length)
@@ -52,7 +52,7 @@ Public Class Lauf001Tests
     End Sub
 
     <Fact>
-    Public Sub J4_banklagernde_Kunden_im_Stapel_neueste_zuletzt()
+    Public Sub Banklagernde_Kunden_im_Stapel_neueste_zuletzt()
         Dim bl() As String = Text.RegularExpressions.Regex.Matches(l.Log("OK"), "Partner (500[23]) /  erstellt").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToArray()
         Dim stapel() As String = PdfSeiten(l.Dateien("Work", "*_BLStapel.pdf").Single())
         Assert.Equal(7, stapel.Length)
@@ -65,7 +65,7 @@ Public Class Lauf001Tests
     End Sub
 
     <Fact>
-    Public Sub J5_J6_J7_Journal_Protokoll_und_Mail()
+    Public Sub Journal_Protokoll_und_Mail()
         Dim journal As DataTable = Tabelle("select eintrag from journaleintrag where datumzeit >= @p0 order by journaleintragnr", l.Start)
         Assert.Equal("Start EDKB14", journal.Rows(0)(0))
         Assert.Equal("Ende EDKB14", journal.Rows(journal.Rows.Count - 1)(0))
@@ -105,7 +105,7 @@ Public Class Lauf001AbgelehntTests
     End Sub
 
     <Fact>
-    Public Sub J2_J9_Office_2010_Vorlage_über_PostScript_und_Distiller()
+    Public Sub Office_2010_Vorlage_über_PostScript_und_Distiller()
         Assert.Single(l.Dateien("DSR", "a_5001.xml.done"))
         Dim seiten() As String = PdfSeiten(l.Dateien("EDKB08", "5001_*_Merged.pdf").Single())
         Assert.Contains("Office-2010-Vorlage für Anna Eins", seiten(0))
@@ -115,7 +115,7 @@ Public Class Lauf001AbgelehntTests
     End Sub
 
     <Fact>
-    Public Sub J3_J8_unbekannter_Kunde_und_Depot_ohne_Adresse_werden_failed()
+    Public Sub Unbekannter_Kunde_und_Depot_ohne_Adresse_werden_failed()
         Assert.Single(l.Dateien("DSR", "b_5004.xml.failed"))
         Assert.Single(l.Dateien("DSR", "c_unbekannt.xml.failed"))
         Dim nok As String = l.Log("NOK")
@@ -132,7 +132,7 @@ End Class
 Public Class Lauf001OhneAvaloqTests
 
     <Fact>
-    Public Sub J8_Avaloq_nicht_erreichbar_lässt_das_Dokument_scheitern()
+    Public Sub Avaloq_nicht_erreichbar_lässt_das_Dokument_scheitern()
         Dim l As New Lauf("001-ohne-avaloq", "001", "DoktypeBriefvorlage", "52", "OracleAdresse", "True", "TimerIntervallInMinuten", "1")
         File.Delete(l.Bin & "avaloq_adressen.txt")
         l.DSR("a_5001.xml", "5001.0000.0001", "Ertrag DSR-5001")

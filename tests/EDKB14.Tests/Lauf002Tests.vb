@@ -26,7 +26,7 @@ Public Class Lauf002Tests
     End Function
 
     <Fact>
-    Public Sub J1_jede_DSR_wird_Brief_plus_DSR_mit_Index_im_EDKB08()
+    Public Sub Jede_DSR_wird_Brief_plus_DSR_mit_Index_im_EDKB08()
         Assert.Equal(3, l.Dateien("DSR", "*.xml.done").Length)
         Dim pdf As String = l.Dateien("EDKB08", "5001_*_Merged.pdf").Single()
         Dim seiten() As String = PdfSeiten(pdf)
@@ -54,7 +54,7 @@ Public Class Lauf002Tests
     End Sub
 
     <Fact>
-    Public Sub J4_banklagernde_Kunden_im_Stapel_neueste_zuerst_mit_Trennblatt()
+    Public Sub Banklagernde_Kunden_im_Stapel_neueste_zuerst_mit_Trennblatt()
         Dim bl() As String = Reihenfolge().Where(Function(p) p <> "5001").ToArray()
         Assert.Equal(2, bl.Length)
         Dim stapel() As String = PdfSeiten(l.Dateien("Work", "*_BLStapel.pdf").Single())
@@ -72,7 +72,7 @@ Public Class Lauf002Tests
     End Sub
 
     <Fact>
-    Public Sub J5_Journal_Start_und_Ende()
+    Public Sub Journal_Start_und_Ende()
         Dim journal As DataTable = Tabelle("select eintrag from journaleintrag where datumzeit >= @p0 and journalnr = -3 order by journaleintragnr", l.Start)
         Assert.Equal("Start EDKB14", journal.Rows(0)(0))
         Assert.Equal("Ende EDKB14", journal.Rows(journal.Rows.Count - 1)(0))
@@ -80,7 +80,7 @@ Public Class Lauf002Tests
     End Sub
 
     <Fact>
-    Public Sub J6_Protokollzeile_mit_OK_CSV_und_BL_Stapel()
+    Public Sub Protokollzeile_mit_OK_CSV_und_BL_Stapel()
         Dim zeile As DataRow = l.Protokoll()
         Dim csv As String = Text.Encoding.UTF8.GetString(CType(zeile("okcsv"), Byte()))
         Assert.StartsWith("Zeit;Partnernr;Kundennr;BLKunde;", csv)
@@ -91,7 +91,7 @@ Public Class Lauf002Tests
     End Sub
 
     <Fact>
-    Public Sub J7_Mail_mit_den_Zahlen()
+    Public Sub Mail_mit_den_Zahlen()
         Dim mail As String = l.Mail()
         Assert.Contains("Dokumente generiert: 3", mail)
         Assert.Contains("Davon banklagernd: 2", mail)
@@ -102,7 +102,7 @@ End Class
 Public Class Lauf002EinzelTests
 
     <Fact>
-    Public Sub J2_Begleitbrief_über_PostScript_und_Distiller_mit_in_out_Ordnern()
+    Public Sub Begleitbrief_über_PostScript_und_Distiller_mit_in_out_Ordnern()
         Dim l As New Lauf("002-distiller", "002", "DoktypeBriefvorlage", "52", "ConvertPDFDirect", "False", "DistillerInOutDirs", "True")
         l.DSR("a_5001.xml", "5001.0000.0001", "Ertrag DSR-5001")
         l.Distiller("PS\in", "PDF\out")
@@ -114,7 +114,7 @@ Public Class Lauf002EinzelTests
     End Sub
 
     <Fact>
-    Public Sub J3_abgelehnte_Eingaben_werden_failed_und_der_Lauf_geht_weiter()
+    Public Sub Abgelehnte_Eingaben_werden_failed_und_der_Lauf_geht_weiter()
         Dim l As New Lauf("002-abgelehnt", "002", "DoktypeBriefvorlage", "52")
         l.DSR("a_unbekannt.xml", "9999.9999.9999", "unbekannt")
         l.DSR("b_ohne.xml", "", "ohne Nummer")
@@ -134,7 +134,7 @@ Public Class Lauf002EinzelTests
     End Sub
 
     <Fact>
-    Public Sub J3_fehlende_Vorlagendatei_lässt_das_Dokument_scheitern()
+    Public Sub Fehlende_Vorlagendatei_lässt_das_Dokument_scheitern()
         Dim l As New Lauf("002-vorlage", "002", "DoktypeBriefvorlage", "50")
         l.DSR("a_5001.xml", "5001.0000.0001", "Ertrag DSR-5001")
         l.Starten002()
