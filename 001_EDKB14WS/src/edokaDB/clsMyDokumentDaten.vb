@@ -37,7 +37,7 @@ Public Class clsMyDokumentDaten
             Else
                 ' True only while the provider has a pending transaction. SqlClient refuses to run
                 ' a command on such a connection unless it is enlisted in that transaction.
-                If (Not m_cpMainConnectionProvider.bIsTransactionPending = False) Then
+                If m_cpMainConnectionProvider.bIsTransactionPending Then
                     cmdObj.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
                 End If
             End If
@@ -95,7 +95,7 @@ Public Class clsMyDokumentDaten
             If m_bMainConnectionIsCreatedLocal Then
                 m_scoMainConnection.Open()
             Else
-                If (Not m_cpMainConnectionProvider.bIsTransactionPending = False) Then
+                If m_cpMainConnectionProvider.bIsTransactionPending Then
                     cmdObj.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
                 End If
             End If

@@ -28,7 +28,7 @@ Public Class clsMyKey_Tabelle
                 ' True only while the shared provider has a pending transaction. SqlClient rejects
                 ' a command on that connection unless the command is enlisted in the open
                 ' transaction.
-                If (Not m_cpMainConnectionProvider.bIsTransactionPending = False) Then
+                If m_cpMainConnectionProvider.bIsTransactionPending Then
                     cmdObj.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
                 End If
             End If

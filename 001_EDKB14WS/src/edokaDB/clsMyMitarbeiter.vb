@@ -40,7 +40,7 @@ Public Class clsMyMitarbeiter
             If m_bMainConnectionIsCreatedLocal Then
                 m_scoMainConnection.Open()
             Else
-                If (Not m_cpMainConnectionProvider.bIsTransactionPending = False) Then
+                If m_cpMainConnectionProvider.bIsTransactionPending Then
                     cmdObj.Transaction = m_cpMainConnectionProvider.stCurrentTransaction
                 End If
             End If

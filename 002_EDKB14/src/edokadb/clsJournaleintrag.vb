@@ -283,9 +283,7 @@ Namespace edokadb
             Set(ByVal Value As System.Data.SqlTypes.SqlInt32)
                 ' Only the setter rejects Null. The field itself stays Null until it is set or
                 ' filled by Insert.
-                Dim iNr As New SqlInt32
-                iNr = Value
-                If iNr.IsNull Then
+                If Value.IsNull Then
                     ' Throws ArgumentOutOfRangeException rather than ArgumentNullException, so
                     ' callers must catch that type.
                     Throw New ArgumentOutOfRangeException("iJournaleintragnr", "iJournaleintragnr can't be NULL")

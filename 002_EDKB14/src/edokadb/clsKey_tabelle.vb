@@ -33,9 +33,7 @@ Namespace edokadb
             Set(ByVal Value As System.Data.SqlTypes.SqlInt32)
                 ' iKeynr, sBeschreibung and iKey_wert reject Null through their setters with
                 ' ArgumentOutOfRangeException. Their fields can still be Null if never set.
-                Dim ikn As New SqlInt32
-                ikn = Value
-                If ikn.IsNull Then
+                If Value.IsNull Then
                     Throw New ArgumentOutOfRangeException("iKeynr", "iKeynr can't be NULL")
                 Else
                     m_iKeynr = Value
@@ -49,9 +47,7 @@ Namespace edokadb
             End Get
             Set(ByVal Value As System.Data.SqlTypes.SqlString)
                 ' An empty string is not Null and is accepted. Only SqlString.Null is refused.
-                Dim sbe As New SqlString
-                sbe = Value
-                If sbe.IsNull Then
+                If Value.IsNull Then
                     Throw New ArgumentOutOfRangeException("sBeschreibung", "sBeschreibung can't be NULL")
                 Else
                     m_sBeschreibung = Value
@@ -64,9 +60,7 @@ Namespace edokadb
                 Return m_iKey_wert
             End Get
             Set(ByVal Value As System.Data.SqlTypes.SqlInt32)
-                Dim ikw As New SqlInt32
-                ikw = Value
-                If ikw.IsNull Then
+                If Value.IsNull Then
                     Throw New ArgumentOutOfRangeException("iKey_wert", "iKey_wert can't be NULL")
                 Else
                     m_iKey_wert = Value

@@ -57,9 +57,7 @@ Namespace edokadb
                 Return m_iMitarbeiternr
             End Get
             Set(ByVal Value As SqlInt32)
-                Dim imn As New SqlInt32
-                imn = Value
-                If imn.IsNull Then
+                If Value.IsNull Then
                     Throw New ArgumentOutOfRangeException("iMitarbeiternr", "iMitarbeiternr can't be NULL")
                 Else
                     m_iMitarbeiternr = Value
@@ -180,9 +178,7 @@ Namespace edokadb
             Set(ByVal Value As System.Data.SqlTypes.SqlInt32)
                 ' Must not be Null, although iMandantnr below may be. The two are checked
                 ' differently.
-                Dim iFu As New SqlInt32
-                iFu = Value
-                If iFu.IsNull Then
+                If Value.IsNull Then
                     Throw New ArgumentOutOfRangeException("iFuermandant", "iFuermandant can't be NULL")
                 Else
                     m_iFuermandant = Value
@@ -197,9 +193,7 @@ Namespace edokadb
             Set(ByVal Value As System.Data.SqlTypes.SqlBoolean)
                 ' Refuses Null while every other boolean here accepts it, so bShowtip is always
                 ' True or False once set.
-                Dim bSh As New SqlBoolean
-                bSh = Value
-                If bSh.IsNull Then
+                If Value.IsNull Then
                     Throw New ArgumentOutOfRangeException("bShowtip", "bShowtip can't be NULL")
                 Else
                     m_bShowtip = Value
