@@ -141,7 +141,6 @@ Partial Module ModMain
                     omydata = myByteArray
                     LogEntry.Writelog(Log.Logtype.Debug, "Logfile in omydata")
                 Else
-                    Dim myByteArray(0) As Byte
                     omydata = DBNull.Value
                 End If
             Catch ex As Exception
@@ -154,7 +153,6 @@ Partial Module ModMain
                 sr1.Close()
                 onokdata = myByteArray
             Else
-                Dim myByteArray(0) As Byte
                 onokdata = DBNull.Value
             End If
             If System.IO.File.Exists(BLStapel) Then

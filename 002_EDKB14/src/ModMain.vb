@@ -151,8 +151,6 @@ Partial Module ModMain
                     logokc = bytOK
                     LogEntry.Writelog(Log.Logtype.Debug, "Logfile in omydata")
                 Else
-                    Dim bytOK(0) As [Byte]
-
                     logokc = DBNull.Value
                 End If
             Catch ex As Exception
@@ -169,8 +167,6 @@ Partial Module ModMain
                 logfehlk = bytNOK
 
             Else
-                Dim bytNOK(0) As [Byte]
-
                 logfehlk = DBNull.Value
             End If
 
@@ -520,10 +516,8 @@ Partial Module ModMain
     End Function
 
     Private Function Merge_Doc() As Boolean
-        Dim key As String
         Dim StObjBL As Acrobat.CAcroPDDoc
         Dim StObjMerge As Acrobat.CAcroPDDoc
-        Dim StObjfile As Acrobat.CAcroPDDoc
 
         LogEntry.Writelog(Log.Logtype.Debug, "PDF-Dokumente zusammenführen start")
         Try
@@ -1008,7 +1002,6 @@ Partial Module ModMain
     Private Sub ins_Barcode()
         Dim i As Integer
         Dim seite As Object
-        Dim rngDoc As Word.Range
         With objword.ActiveDocument.BuiltInDocumentProperties
             Dim seitenzahl As Long = CLng(.Item("NUMBER OF PAGES").Value)
 
@@ -1077,7 +1070,6 @@ Partial Module ModMain
     Private Sub Insert_TextFelder()
         Dim i As Integer
         Dim seite As Object
-        Dim rngDoc As Word.Range
         With objword.ActiveDocument.BuiltInDocumentProperties
 
             Dim seitenzahl As Long = CLng(.Item("NUMBER OF PAGES").Value)
