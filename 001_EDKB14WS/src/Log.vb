@@ -42,11 +42,11 @@ Public Class Log
                 FileOpen(99, mLogFileDebug, OpenMode.Append)
         End Select
         If logtype = Logtype.Debug And mdebugmode = True Then
-            WriteLine(99, Now.ToString & Chr(9) & Inhalt)
+            WriteLine(99, Now.ToString & vbTab & Inhalt)
         Else
 
             If logtype = Logtype.OK Or logtype = Logtype.NOK Then
-                WriteLine(99, Now.ToString & Chr(9) & Inhalt)
+                WriteLine(99, Now.ToString & vbTab & Inhalt)
             End If
         End If
         FileClose(99)

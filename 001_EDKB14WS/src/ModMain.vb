@@ -944,7 +944,7 @@ Partial Module ModMain
     Private Sub HeaderFooterAnzeigen()
         'Fußzeilen Kopfzeilen eingeblendet Screen Refresh (kein Securitypopup)
         ' Sicherstellen, dass alle Zusatzausschnitte geschlossen sind
-        If objword.ActiveWindow.View.SplitSpecial <> 0 Then
+        If objword.ActiveWindow.View.SplitSpecial <> Word.WdSpecialPane.wdPaneNone Then
             objword.ActiveWindow.Panes(2).Close()
 
         End If
@@ -1003,7 +1003,7 @@ Partial Module ModMain
         myselection = objword.Selection
         Dim whatpar As Object = Word.WdUnits.wdStory
         myselection.HomeKey(whatpar)
-        If objword.ActiveWindow.View.SplitSpecial <> 0 Then
+        If objword.ActiveWindow.View.SplitSpecial <> Word.WdSpecialPane.wdPaneNone Then
             objword.ActiveWindow.Panes(2).Close()
         End If
         If objword.ActiveWindow.ActivePane.View.Type = Word.WdViewType.wdNormalView Or objword.ActiveWindow.ActivePane.View.Type = Word.WdViewType.wdOutlineView Then

@@ -501,7 +501,7 @@ Partial Module ModMain
 
             ' PDFDSR is upper-cased for the export. Windows file names ignore case, so PDFExists
             ' still finds the file.
-            docword.ExportAsFixedFormat(sDestPath.ToString(), 17, False, 0, 0, 1, 1, 0, False, -1, 0, -1, -1, False)
+            docword.ExportAsFixedFormat(sDestPath, Word.WdExportFormat.wdExportFormatPDF, False, Word.WdExportOptimizeFor.wdExportOptimizeForPrint, Word.WdExportRange.wdExportAllDocument, 1, 1, Word.WdExportItem.wdExportDocumentContent, False, True, Word.WdExportCreateBookmarks.wdExportCreateNoBookmarks, True, True, False)
 
 
             docword.Close(False)
