@@ -313,14 +313,14 @@ Partial Module ModMain
                     PSDSR = Param.PSDir & "in\" & partner.iNRPAR00.ToString & "_" & TimeStamp & "_DSR.ps"
                     PDFDSR = Param.PDFDir & "out\" & partner.iNRPAR00.ToString & "_" & TimeStamp & "_DSR.PDF"
                     PDFMergeddoc = Param.PDFDir & "out\" & partner.iNRPAR00.ToString & "_" & TimeStamp & "_Merged.pdf"
-                    IndMergeDoc = Param.PDFDir & "out\" & partner.iNRPAR00.ToString & "_" & TimeStamp.ToString & "_merged.IND"
+                    IndMergeDoc = Param.PDFDir & "out\" & partner.iNRPAR00.ToString & "_" & TimeStamp & "_merged.IND"
                 Else
                     PSBegleitbrief = Param.PSDir & partner.iNRPAR00.ToString & "_" & TimeStamp & "_Doc.ps"
                     PDFBegleitbrief = Param.PDFDir & partner.iNRPAR00.ToString & "_" & TimeStamp & "_Doc.PDF"
                     PSDSR = Param.PSDir & partner.iNRPAR00.ToString & "_" & TimeStamp & "_DSR.ps"
                     PDFDSR = Param.PDFDir & partner.iNRPAR00.ToString & "_" & TimeStamp & "_DSR.PDF"
                     PDFMergeddoc = Param.PDFDir & partner.iNRPAR00.ToString & "_" & TimeStamp & "_Merged.pdf"
-                    IndMergeDoc = Param.PDFDir & partner.iNRPAR00.ToString & "_" & TimeStamp.ToString & "_merged.ind"
+                    IndMergeDoc = Param.PDFDir & partner.iNRPAR00.ToString & "_" & TimeStamp & "_merged.ind"
                 End If
                 LogEntry.Writelog(Log.Logtype.Debug, "--> " & Now.ToString & " <---------------------------------------------------------------")
                 LogEntry.Writelog(Log.Logtype.Debug, "Word Begleitbrief: " & DocBegleitbrief)
@@ -494,7 +494,7 @@ Partial Module ModMain
             Dim pdfexportstring As String
 
             pdfexportstring = UCase(PDFDSR)
-            docword.ExportAsFixedFormat(pdfexportstring.ToString, Word.WdExportFormat.wdExportFormatPDF, False, Word.WdExportOptimizeFor.wdExportOptimizeForPrint, Word.WdExportRange.wdExportAllDocument, 1, 1, Word.WdExportItem.wdExportDocumentContent, False, True, Word.WdExportCreateBookmarks.wdExportCreateNoBookmarks, True, True, False)
+            docword.ExportAsFixedFormat(pdfexportstring, Word.WdExportFormat.wdExportFormatPDF, False, Word.WdExportOptimizeFor.wdExportOptimizeForPrint, Word.WdExportRange.wdExportAllDocument, 1, 1, Word.WdExportItem.wdExportDocumentContent, False, True, Word.WdExportCreateBookmarks.wdExportCreateNoBookmarks, True, True, False)
 
             ' Closed without saving, so the rewritten XML stays as change_XML_Document left it.
             docword.Close(False, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
@@ -561,7 +561,7 @@ Partial Module ModMain
     ''' </summary>
     Private Function PDFExists() As Boolean
         Dim startzeit As DateTime = Now()
-        LogEntry.Writelog(Log.Logtype.Debug, "Wait-Loop initialisiert" & " - " & Param.WaitLoop.ToString & " Minuten -" & TimeStamp.ToString)
+        LogEntry.Writelog(Log.Logtype.Debug, "Wait-Loop initialisiert" & " - " & Param.WaitLoop.ToString & " Minuten -" & TimeStamp)
         startzeit = startzeit.AddMinutes(Param.WaitLoop)
         Do While Now() < startzeit
             wait(2)
@@ -595,7 +595,7 @@ Partial Module ModMain
                 ' is seven characters past the end of that label.
                 If Lesetext.IndexOf("Berichtszeitraum:") > 0 Then
                     Steuerjahr = Lesetext.Substring(Lesetext.IndexOf("Berichtszeitraum:") + 24, 4)
-                    LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr.ToString)
+                    LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr)
                 End If
                 If Lesetext.IndexOf("<w:t>Nr.") > 0 Then
                     ' Takes the 15 characters after "Nr.", keeps DepotNr raw, and joins the
@@ -614,8 +614,8 @@ Partial Module ModMain
                         ' the same file below.
                         FileClose(1)
                         If Param.AdresseAbOracle = True Then
-                            LogEntry.Writelog(Log.Logtype.Debug, "DepotNr für Oracladresse: " & DepotNr.ToString)
-                            If Get_Oracle_Adresse(Trim(DepotNr.ToString)) = False Then
+                            LogEntry.Writelog(Log.Logtype.Debug, "DepotNr für Oracladresse: " & DepotNr)
+                            If Get_Oracle_Adresse(Trim(DepotNr)) = False Then
                                 LogEntry.Writelog(Log.Logtype.NOK, "Oracle-Adresse1: " & DepotNr & " nicht vorhanden")
                                 Return False
                             End If
@@ -623,7 +623,7 @@ Partial Module ModMain
                         LogEntry.Writelog(Log.Logtype.Debug, "-->Partner<--")
                         LogEntry.Writelog(Log.Logtype.Debug, "Kundenummer: " & partner.iNRPAR00.ToString)
                         LogEntry.Writelog(Log.Logtype.Debug, "Depot-Nummer: " & DepotNr)
-                        LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr.ToString)
+                        LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr)
 
                         LogEntry.Writelog(Log.Logtype.Debug, "Vorlagendaten.cleaer")
                         vorlagendaten.Rows.Clear()

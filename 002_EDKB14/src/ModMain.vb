@@ -336,7 +336,7 @@ Partial Module ModMain
                 PDFDSR = Param.PDFDir & "out\" & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_DSR.PDF"
 
                 PDFMergeddoc = Param.PDFDir & "out\" & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_Merged.pdf"
-                IndMergeDoc = Param.PDFDir & "out\" & partner.iNRPAR00.ToString() & "_" & TimeStamp.ToString() & "_merged.IND"
+                IndMergeDoc = Param.PDFDir & "out\" & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_merged.IND"
             Else
                 PSBegleitbrief = Param.PSDir & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_Doc.ps"
                 PDFBegleitbrief = Param.PDFDir & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_Doc.PDF"
@@ -345,7 +345,7 @@ Partial Module ModMain
                 PDFDSR = Param.PDFDir & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_DSR.PDF"
 
                 PDFMergeddoc = Param.PDFDir & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_Merged.pdf"
-                IndMergeDoc = Param.PDFDir & partner.iNRPAR00.ToString() & "_" & TimeStamp.ToString() & "_merged.ind"
+                IndMergeDoc = Param.PDFDir & partner.iNRPAR00.ToString() & "_" & TimeStamp & "_merged.ind"
             End If
             LogEntry.Writelog(Log.Logtype.Debug, "--> " & Now.ToString() & " <---------------------------------------------------------------")
             LogEntry.Writelog(Log.Logtype.Debug, "Word Begleitbrief: " & DocBegleitbrief)
@@ -594,7 +594,7 @@ Partial Module ModMain
     ''' </summary>
     Private Function PDFExists() As Boolean
         Dim dt As DateTime = Now()
-        LogEntry.Writelog(Log.Logtype.Debug, "Wait-Loop initialisiert - " & Param.WaitLoop.ToString() & " Minuten -" & TimeStamp.ToString())
+        LogEntry.Writelog(Log.Logtype.Debug, "Wait-Loop initialisiert - " & Param.WaitLoop.ToString() & " Minuten -" & TimeStamp)
         dt = dt.AddMinutes(Param.WaitLoop)
         Do While Now() < dt
 
@@ -636,7 +636,7 @@ Partial Module ModMain
                     ' a Berichtszeitraum field read before the first "Nr." field is kept, because
                     ' the function returns at that point.
                     Steuerjahr = strLine.Substring(strLine.IndexOf("Berichtszeitraum:") + 24, 4)
-                    LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr.ToString())
+                    LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr)
 
                 End If
 
@@ -647,7 +647,7 @@ Partial Module ModMain
                     Kundennr = strLine.Substring(strLine.IndexOf("<w:t>Nr.") + 8, 15)
                     DepotNr = Kundennr
                     Kundennr = Kundennr.Substring(1, 4) & Kundennr.Substring(6, 4) & Kundennr.Substring(11, 4)
-                    LogEntry.Writelog(Log.Logtype.Debug, "Kundennummer: " & Kundennr.ToString())
+                    LogEntry.Writelog(Log.Logtype.Debug, "Kundennummer: " & Kundennr)
                     If Not Check_Partner(Kundennr) Then
                         LogEntry.Writelog(Log.Logtype.NOK, "Partner: " & Kundennr & " nicht vorhanden")
                         FileClose(1)
@@ -658,8 +658,8 @@ Partial Module ModMain
                     FileClose(1)
                     If Param.AdresseAbOracle = True Then
 
-                        LogEntry.Writelog(Log.Logtype.Debug, "DepotNr für Oracladresse: " & DepotNr.ToString())
-                        If get_oracle_adresse(Trim(DepotNr.ToString())) = False Then
+                        LogEntry.Writelog(Log.Logtype.Debug, "DepotNr für Oracladresse: " & DepotNr)
+                        If get_oracle_adresse(Trim(DepotNr)) = False Then
                             LogEntry.Writelog(Log.Logtype.NOK, "Oracle-Adresse: " & DepotNr & " nicht vorhanden")
 
                             FileClose(1)
@@ -669,7 +669,7 @@ Partial Module ModMain
                     LogEntry.Writelog(Log.Logtype.Debug, "-->Partner<--")
                     LogEntry.Writelog(Log.Logtype.Debug, "Kundenummer: " & partner.iNRPAR00.ToString())
                     LogEntry.Writelog(Log.Logtype.Debug, "Depot-Nummer: " & DepotNr)
-                    LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr.ToString())
+                    LogEntry.Writelog(Log.Logtype.Debug, "Steuerjahr: " & Steuerjahr)
 
 
                     '' hier Vorlagendaten lesen 
@@ -1276,8 +1276,8 @@ Partial Module ModMain
 
             objCmd.Parameters.Add("i_cont_id", OleDbType.VarChar, 1000)
             objCmd.CommandType = CommandType.StoredProcedure
-            LogEntry.Writelog(Log.Logtype.Debug, "DepotNr: " & depotnr.ToString)
-            objCmd.Parameters(0).Value = depotnr.ToString
+            LogEntry.Writelog(Log.Logtype.Debug, "DepotNr: " & depotnr)
+            objCmd.Parameters(0).Value = depotnr
             objCmd.Parameters(0).Direction = ParameterDirection.Input
 
             objConn.Open()
