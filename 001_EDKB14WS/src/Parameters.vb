@@ -265,7 +265,7 @@ Public Class Parameters
     Private iAnzDokumente As Integer
     Private iDokTypeBriefvorlage As Integer
     Private sPSDir, sPDFDir, sPSPrinter As String
-    Private m_edkb08dir As Object
+    Private m_edkb08dir As String
     Private m_logdir As String
     Private m_waitloop As Integer
     Private m_covertpdfdirect As Boolean

@@ -44,25 +44,25 @@ Public Class clsImportdata
 
             If Me.generate_indexdata Then
                 'DSR und Indexdatei ist in DMS gelange und kann an EDKB08 übergebern werden
-                Dim s1 As String
+                Dim pfad As String
                 Dim pos As Integer
-                Dim s2 As String
+                Dim dateiname As String
 
 
-                s1 = DSRFilename
-                pos = s1.LastIndexOf("\")
+                pfad = DSRFilename
+                pos = pfad.LastIndexOf("\")
                 ' Only the file name is kept: "C:\out\doc1.pdf" gives pos 6 and "doc1.pdf". With
                 ' no backslash, pos is -1 and the whole string is kept.
-                s2 = s1.Substring(pos + 1)
+                dateiname = pfad.Substring(pos + 1)
                 ' edkb08dir is joined without a separator, so it must end with a backslash. The
                 ' document moves before its index, so if the second move fails the document is
                 ' already in the import folder and the caller gets False.
-                System.IO.File.Move(DSRFilename, edkb08dir & s2)
+                System.IO.File.Move(DSRFilename, edkb08dir & dateiname)
 
-                s1 = indexfilename
-                pos = s1.LastIndexOf("\")
-                s2 = s1.Substring(pos + 1)
-                System.IO.File.Move(indexfilename, edkb08dir & s2)
+                pfad = indexfilename
+                pos = pfad.LastIndexOf("\")
+                dateiname = pfad.Substring(pos + 1)
+                System.IO.File.Move(indexfilename, edkb08dir & dateiname)
 
                 Return True
             Else
@@ -100,15 +100,15 @@ Public Class clsImportdata
             dr("PARTNERNR") = m_partnernr.ToString
             dr("Dokumenttypnr") = m_dokumenttypnr.ToString
 
-            Dim s1 As String
-            Dim pos As Object
-            Dim s2 As Object
+            Dim pfad As String
+            Dim pos As Integer
+            Dim dateiname As String
 
-            s1 = m_dsrfilename
-            pos = s1.LastIndexOf("\")
-            s2 = s1.Substring(pos + 1)
+            pfad = m_dsrfilename
+            pos = pfad.LastIndexOf("\")
+            dateiname = pfad.Substring(pos + 1)
 
-            dr("dateiname") = s2
+            dr("dateiname") = dateiname
 
             dr("Dateiformat") = "PDF"
             ' Now.ToString writes the date in the current culture's format.

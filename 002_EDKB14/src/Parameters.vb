@@ -12,7 +12,7 @@ Public Class Parameters
     Private sPSDir As String
     Private sPDFDir As String
     Private sPSPrinter As String
-    Private m_edkb08dir
+    Private m_edkb08dir As String
     Private m_logdir As String
     Private m_waitloop As Integer
     Private m_covertpdfdirect As Boolean

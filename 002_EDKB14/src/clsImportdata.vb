@@ -11,7 +11,6 @@ Public Class clsImportdata
 
     Public Function Importdaten_erstellen(ByVal partnernr As Integer, ByVal dokumenttypnr As Integer, ByVal DSRFilename As String, ByVal indexfilename As String, ByVal edkb08dir As String, ByVal dokumentid As String, ByVal blkunde As Int32) As Boolean
 
-        Dim functionReturnValue As Boolean
         ' Cleared each call so nothing from the previous document carries over.
         Importdata.Tables.Clear()
         Importdata.ReadXml(ApplicationPath() & "edkb08struktur.xml")
@@ -30,23 +29,22 @@ Public Class clsImportdata
 
         If generate_indexdata() Then
             Dim Pos As Integer
-            Dim TempString As String
-            TempString = DSRFilename
+            Dim pfad As String
+            pfad = DSRFilename
             ' No backslash gives -1, keeping the whole name; edkb08dir needs a trailing separator.
-            Pos = TempString.LastIndexOf("\")
+            Pos = pfad.LastIndexOf("\")
             Dim filename As String
-            filename = TempString.Substring(Pos + 1)
+            filename = pfad.Substring(Pos + 1)
             ' The PDF moves before the index file, and File.Move throws if the target already
             ' exists.
             System.IO.File.Move(DSRFilename, edkb08dir & filename)
-            TempString = indexfilename
-            Pos = TempString.LastIndexOf("\")
-            filename = TempString.Substring(Pos + 1)
+            pfad = indexfilename
+            Pos = pfad.LastIndexOf("\")
+            filename = pfad.Substring(Pos + 1)
             System.IO.File.Move(indexfilename, edkb08dir & filename)
-            functionReturnValue = True
-        Else
+            Return True
         End If
-        Return functionReturnValue
+        Return False
     End Function
 
 
@@ -73,11 +71,11 @@ Public Class clsImportdata
             dr("Dokumenttypnr") = m_dokumenttypnr.ToString
 
             Dim Pos As Integer
-            Dim Dateiname As String
-            Dateiname = m_dsrfilename
-            Pos = Dateiname.LastIndexOf("\")
+            Dim pfad As String
+            pfad = m_dsrfilename
+            Pos = pfad.LastIndexOf("\")
 
-            Dim filename As Object = Dateiname.Substring(Pos + 1)
+            Dim filename As String = pfad.Substring(Pos + 1)
             dr("dateiname") = filename
             dr("Dateiformat") = "PDF"
             dr("Archivdatum") = Now.ToString
