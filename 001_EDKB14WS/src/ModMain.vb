@@ -560,10 +560,10 @@ Partial Module ModMain
     ''' it waits five more seconds before returning True.
     ''' </summary>
     Private Function PDFExists() As Boolean
-        Dim startzeit As DateTime = Now()
+        Dim ablaufzeit As DateTime = Now()
         LogEntry.Writelog(Log.Logtype.Debug, "Wait-Loop initialisiert" & " - " & Param.WaitLoop.ToString & " Minuten -" & TimeStamp)
-        startzeit = startzeit.AddMinutes(Param.WaitLoop)
-        Do While Now() < startzeit
+        ablaufzeit = ablaufzeit.AddMinutes(Param.WaitLoop)
+        Do While Now() < ablaufzeit
             wait(2)
             If System.IO.File.Exists(PDFBegleitbrief) And System.IO.File.Exists(PDFDSR) Then
                 LogEntry.Writelog(Log.Logtype.Debug, "PDFs erstellt - " & Now().ToString)
@@ -901,9 +901,9 @@ Partial Module ModMain
     ''' Zero or negative values return at once.
     ''' </summary>
     Private Function wait(ByVal sec As Integer)
-        Dim startzeit As DateTime = Now()
-        startzeit = startzeit.AddSeconds(sec)
-        Do While Now() < startzeit
+        Dim ablaufzeit As DateTime = Now()
+        ablaufzeit = ablaufzeit.AddSeconds(sec)
+        Do While Now() < ablaufzeit
             System.Threading.Thread.Sleep(1000)
         Loop
     End Function

@@ -866,29 +866,26 @@ Partial Module ModMain
         Dim MeinKey As Long = MyKey.get_dbkey("dokument")
         conn.CloseConnection(False)
         Dim StrKey As String = "OFFEDK000"
-        Dim StrKey_Anfang As String
-        StrKey_Anfang = Str(Year(Now))
-        While Left(StrKey_Anfang, 1) = " "
-            Dim StrKey_L As Integer = Len(StrKey_Anfang)
-            StrKey_Anfang = Right(StrKey_Anfang, StrKey_L - 1)
+        Dim StrKey_Teil As String
+        StrKey_Teil = Str(Year(Now))
+        While Left(StrKey_Teil, 1) = " "
+            StrKey_Teil = Right(StrKey_Teil, Len(StrKey_Teil) - 1)
         End While
-        StrKey += StrKey_Anfang
-        StrKey_Anfang = Str(MeinKey)
-        While Left(StrKey_Anfang, 1) = " "
-            Dim StrKey_L As Integer = Len(StrKey_Anfang)
-            StrKey_Anfang = Right(StrKey_Anfang, StrKey_L - 1)
+        StrKey += StrKey_Teil
+        StrKey_Teil = Str(MeinKey)
+        While Left(StrKey_Teil, 1) = " "
+            StrKey_Teil = Right(StrKey_Teil, Len(StrKey_Teil) - 1)
         End While
-        While Len(StrKey_Anfang) < 8
-            StrKey_Anfang = "0" & StrKey_Anfang
+        While Len(StrKey_Teil) < 8
+            StrKey_Teil = "0" & StrKey_Teil
         End While
 
-        StrKey += StrKey_Anfang
-        StrKey_Anfang = Pruefziffer(Right(StrKey, 15))
-        While Left(StrKey_Anfang, 1) = " "
-            Dim StrKey_L As Integer = Len(StrKey_Anfang)
-            StrKey_Anfang = Right(StrKey_Anfang, StrKey_L - 1)
+        StrKey += StrKey_Teil
+        StrKey_Teil = Pruefziffer(Right(StrKey, 15))
+        While Left(StrKey_Teil, 1) = " "
+            StrKey_Teil = Right(StrKey_Teil, Len(StrKey_Teil) - 1)
         End While
-        StrKey += StrKey_Anfang
+        StrKey += StrKey_Teil
 
         Return StrKey
 
