@@ -75,7 +75,7 @@ Public Class clsOffice_Vorlage_Datei
             ' The parameter was created with an SqlInt32 value, so SqlClient hands its output
             ' Value back as SqlInt32. The CType depends on that, and it must run after
             ' ExecuteNonQuery, since the output is only filled in once the procedure has run.
-            m_iErrorCode = New SqlTypes.SqlInt32(CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32))
+            m_iErrorCode = CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
             ' A NULL code never equals SqlInt32(0), so a procedure that leaves @iErrorCode unset
             ' is treated as a failure too. For example, 0 passes, while 5 or NULL both throw.
             If m_iErrorCode.Equals(New SqlTypes.SqlInt32(0)) = False Then
@@ -133,7 +133,7 @@ Public Class clsOffice_Vorlage_Datei
                 End If
             End If
             sqlCmdEx.ExecuteNonQuery()
-            m_iErrorCode = New SqlTypes.SqlInt32(CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32))
+            m_iErrorCode = CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
             If m_iErrorCode.Equals(New SqlTypes.SqlInt32(0)) = False Then
                 Throw New Exception("Stored Procedure 'pr_Office_Vorlage_Datei_Update' reported the ErrorCode: " & m_iErrorCode.ToString)
             End If
@@ -167,7 +167,7 @@ Public Class clsOffice_Vorlage_Datei
                 End If
             End If
             sqlCmdEx.ExecuteNonQuery()
-            m_iErrorCode = New SqlTypes.SqlInt32(CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32))
+            m_iErrorCode = CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
             If m_iErrorCode.Equals(New SqlTypes.SqlInt32(0)) = False Then
                 Throw New Exception("Stored Procedure 'pr_Office_Vorlage_Datei_Delete' reported the ErrorCode: " & m_iErrorCode.ToString)
             End If
@@ -213,7 +213,7 @@ Public Class clsOffice_Vorlage_Datei
             sqlDataAdapter.Fill(dataTabResult)
             ' Fill reads the whole result and closes its reader before returning. Only after that
             ' is the output parameter available.
-            m_iErrorCode = New SqlTypes.SqlInt32(CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32))
+            m_iErrorCode = CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
             If m_iErrorCode.Equals(New SqlTypes.SqlInt32(0)) = False Then
                 Throw New Exception("Stored Procedure 'pr_Office_Vorlage_Datei_SelectOne' reported the ErrorCode: " & m_iErrorCode.ToString)
             End If
@@ -315,7 +315,7 @@ Public Class clsOffice_Vorlage_Datei
                 End If
             End If
             sqlDataAdapter.Fill(dataTabResult)
-            m_iErrorCode = New SqlTypes.SqlInt32(CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32))
+            m_iErrorCode = CType(sqlCmdEx.Parameters.Item("@iErrorCode").Value, SqlTypes.SqlInt32)
             If m_iErrorCode.Equals(New SqlTypes.SqlInt32(0)) = False Then
                 Throw New Exception("Stored Procedure 'pr_Office_Vorlage_Datei_SelectAll' reported the ErrorCode: " & m_iErrorCode.ToString)
             End If

@@ -219,7 +219,7 @@ Public Class clsVV
 			cmdToExecute.ExecuteNonQuery()
 			' The output error code can only be read after execution. The stored procedure sets
 			' it, and any value other than zero becomes an exception on the next lines.
-			m_iErrorCode = New SqlInt32(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 
 			' Throw an exception if stored procedure returned an error.
 			If m_iErrorCode.Equals(CType(0, SqlInt32)) = False Then
@@ -420,7 +420,7 @@ Public Class clsVV
 			End If
 
 			cmdToExecute.ExecuteNonQuery()
-			m_iErrorCode = New SqlInt32(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 
 			' Throw an exception if stored procedure returned an error.
 			If m_iErrorCode.Equals(CType(0, SqlInt32)) = False Then
@@ -513,7 +513,7 @@ Public Class clsVV
 			End If
 
 			cmdToExecute.ExecuteNonQuery()
-			m_iErrorCode = New SqlInt32(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 
 			' Throw an exception if stored procedure returned an error.
 			If m_iErrorCode.Equals(CType(0, SqlInt32)) = False Then
@@ -610,7 +610,7 @@ Public Class clsVV
 			' Fill runs on the connection set up above. It reads the whole result before the
 			' output error code is taken on the next line.
 			sdaAdapter.Fill(resultTable)
-			m_iErrorCode = New SqlInt32(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 
 			' Throw an exception if stored procedure returned an error.
 			If m_iErrorCode.Equals(CType(0, SqlInt32)) = False Then
@@ -755,7 +755,7 @@ Public Class clsVV
 			' Unlike SelectOne, the members are left untouched, and rows are only available from
 			' the returned table.
 			sdaAdapter.Fill(resultTable)
-			m_iErrorCode = New SqlInt32(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 
 			' Throw an exception if stored procedure returned an error.
 			If m_iErrorCode.Equals(CType(0, SqlInt32)) = False Then
