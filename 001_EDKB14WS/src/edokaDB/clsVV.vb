@@ -78,7 +78,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													0, _
+													False, _
 													10, _
 													0, _
 													"", _
@@ -89,7 +89,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -100,7 +100,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -113,7 +113,7 @@ Public Class clsVV
 													SqlDbType.NVarChar, _
 													35, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -124,7 +124,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -135,7 +135,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													35, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -146,7 +146,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													16, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -157,7 +157,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													16, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -168,7 +168,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -179,7 +179,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													1, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -192,7 +192,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Output, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -292,7 +292,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													0, _
+													False, _
 													10, _
 													0, _
 													"", _
@@ -303,7 +303,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -314,7 +314,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -325,7 +325,7 @@ Public Class clsVV
 													SqlDbType.NVarChar, _
 													35, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -336,7 +336,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -347,7 +347,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													35, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -358,7 +358,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													16, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -369,7 +369,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													16, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -380,7 +380,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -391,7 +391,7 @@ Public Class clsVV
 													SqlDbType.VarChar, _
 													1, _
 													ParameterDirection.Input, _
-													1, _
+													True, _
 													0, _
 													0, _
 													"", _
@@ -402,7 +402,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Output, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -484,7 +484,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													0, _
+													False, _
 													10, _
 													0, _
 													"", _
@@ -495,7 +495,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Output, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -579,7 +579,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Input, _
-													0, _
+													False, _
 													10, _
 													0, _
 													"", _
@@ -590,7 +590,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Output, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
@@ -735,7 +735,7 @@ Public Class clsVV
 													SqlDbType.Int, _
 													4, _
 													ParameterDirection.Output, _
-													1, _
+													True, _
 													10, _
 													0, _
 													"", _
