@@ -523,9 +523,8 @@ Public Class clsOffice_vorlage
 
 			' The cast to SqlInt32 works only because the output parameter was created with an
 			' SqlInt32 value, so SqlClient hands the result back as an SqlInt32. If the procedure
-			' leaves @iErrorCode NULL, CInt raises SqlNullValueException, which the Catch below
-			' wraps.
-			m_iErrorCode = New SqlInt32(CInt(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)))
+			' leaves @iErrorCode NULL, the check below fails on it, and the Catch wraps that.
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 			' Any code other than 0 becomes an exception inside the Try. The Catch wraps it again,
 			' so callers find the procedure's message in InnerException. This method returns True
 			' or throws, and never returns False.
@@ -909,7 +908,7 @@ Public Class clsOffice_vorlage
 			End If
 			cmdToExecute.ExecuteNonQuery()
 
-			m_iErrorCode = New SqlInt32(CInt(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
 				Throw New Exception("Stored Procedure 'pr_office_vorlage_Update' reported the ErrorCode: " & m_iErrorCode.ToString)
 			Else
@@ -983,7 +982,7 @@ Public Class clsOffice_vorlage
 			End If
 			cmdToExecute.ExecuteNonQuery()
 
-			m_iErrorCode = New SqlInt32(CInt(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
 				Throw New Exception("Stored Procedure 'pr_office_vorlage_Delete' reported the ErrorCode: " & m_iErrorCode.ToString)
 			Else
@@ -1064,7 +1063,7 @@ Public Class clsOffice_vorlage
 			' so @iErrorCode must be read after Fill and never before.
 			da.Fill(dt)
 
-			m_iErrorCode = New SqlInt32(CInt(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
 
 				Throw New Exception("Stored Procedure 'pr_office_vorlage_SelectOne' reported the ErrorCode: " & m_iErrorCode.ToString)
@@ -1281,7 +1280,7 @@ Public Class clsOffice_vorlage
 			' owner, Fill opens and closes it by itself, and outside any transaction.
 			da.Fill(dt)
 
-			m_iErrorCode = New SqlInt32(CInt(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
 
 				Throw New Exception("Stored Procedure 'pr_office_vorlage_SelectAll' reported the ErrorCode: " & m_iErrorCode.ToString)

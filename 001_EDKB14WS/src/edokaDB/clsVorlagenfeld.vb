@@ -73,8 +73,8 @@ Public Class clsVorlagenfeld
       cmdToExecute.ExecuteNonQuery()
 
       ' The error code is read only after the procedure has run. If the procedure leaves it NULL,
-      ' the conversion to Int32 throws, and that is also wrapped as a failure below.
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      ' the check below fails on it, and that is also wrapped as a failure.
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       ' Any nonzero code counts as failure. The code stays in m_iErrorCode and goes into the
       ' message.
@@ -143,7 +143,7 @@ Public Class clsVorlagenfeld
 
       cmdToExecute.ExecuteNonQuery()
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_Update' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -193,7 +193,7 @@ Public Class clsVorlagenfeld
 
       cmdToExecute.ExecuteNonQuery()
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_UpdateAllWdokumenttypnrLogic' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -243,7 +243,7 @@ Public Class clsVorlagenfeld
 
       cmdToExecute.ExecuteNonQuery()
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_UpdateAllWvorlagenfeldregelnrLogic' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -291,7 +291,7 @@ Public Class clsVorlagenfeld
 
       cmdToExecute.ExecuteNonQuery()
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_Delete' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -349,7 +349,7 @@ Public Class clsVorlagenfeld
 
       ' The output parameter only gets the procedure's value once Fill has read and closed the
       ' result set. This read must stay after Fill, or it would not see the error code.
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_SelectOne' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -478,7 +478,7 @@ Public Class clsVorlagenfeld
 
       da.Fill(dt)
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_SelectAll' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -535,7 +535,7 @@ Public Class clsVorlagenfeld
 
       da.Fill(dt)
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_SelectAllWdokumenttypnrLogic' reported the ErrorCode: " & m_iErrorCode.ToString())
@@ -592,7 +592,7 @@ Public Class clsVorlagenfeld
 
       da.Fill(dt)
 
-      m_iErrorCode = CType(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32), Int32)
+      m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlTypes.SqlInt32)
 
       If Not (m_iErrorCode.Equals(New SqlTypes.SqlInt32(0))) Then
         Throw New System.Exception("Stored Procedure 'pr_vorlagenfeld_SelectAllWvorlagenfeldregelnrLogic' reported the ErrorCode: " & m_iErrorCode.ToString())

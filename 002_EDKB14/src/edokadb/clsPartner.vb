@@ -78,7 +78,7 @@ Public Class clsPartner
 
 			da.Fill(dt)
 
-			m_iErrorCode = New SqlInt32(CInt(CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)))
+			m_iErrorCode = CType(cmdToExecute.Parameters("@iErrorCode").Value, SqlInt32)
 			If Not m_iErrorCode.Equals(New SqlInt32(0)) Then
 
 				Throw New Exception("Stored Procedure 'pr_partner_SelectOne' reported the ErrorCode: " & m_iErrorCode.ToString)
