@@ -9,8 +9,8 @@ cd "$(dirname "$0")"
 teil=${1:?002 oder 001}
 export MONO_IOMAP=all
 case $teil in
-  002) projekt=002_EDKB14/src/EDKB14.vbproj; exe=EDKB14.exe ;;
-  001) projekt=001_EDKB14WS/src/EDKB14WS.vbproj; exe=EDKB14WS.exe ;;
+  002) projekt=EDKB14/src/EDKB14.vbproj; exe=EDKB14.exe ;;
+  001) projekt=EDKB14WS/src/EDKB14WS.vbproj; exe=EDKB14WS.exe ;;
   *) echo "start.sh 002|001 [stop]" >&2; exit 2 ;;
 esac
 arbeit=/tmp/edkb14/$teil
@@ -23,7 +23,7 @@ dotnet build "$projekt" -v q -nologo >/dev/null
 bash stubs/SqlServer/start.sh
 # The folders of Parameters.xml (\tmp\edkb14\<teil>\...), the separator sheet in WorkDir
 mkdir -p "$arbeit"/{DSR,Work,PS/in,PDF/out,EDKB08,Log}
-cp 002_EDKB14/src/Trennblatt.pdf "$arbeit/Work/"
+cp EDKB14/src/Trennblatt.pdf "$arbeit/Work/"
 # Distiller's watched folders, for DistillerInOutDirs False and True
 if [ ! -f "$arbeit/distiller.pid" ] || ! kill -0 "$(cat "$arbeit/distiller.pid")" 2>/dev/null; then
   ( bash stubs/Distiller/distiller.sh "$arbeit/PS" "$arbeit/PDF" & bash stubs/Distiller/distiller.sh "$arbeit/PS/in" "$arbeit/PDF/out" & wait ) >/dev/null 2>&1 &

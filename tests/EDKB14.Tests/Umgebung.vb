@@ -84,9 +84,9 @@ Public Class Lauf
         For Each unter As String In {"DSR", "Work", "PS", "PS\in", "PDF", "PDF\out", "EDKB08", "Log", "bin"}
             Directory.CreateDirectory(Lokal(Ordner & unter))
         Next
-        File.Copy(Wurzel() & "002_EDKB14/src/Trennblatt.pdf", Lokal(Ordner & "Work\Trennblatt.pdf"))
+        File.Copy(Wurzel() & "EDKB14/src/Trennblatt.pdf", Lokal(Ordner & "Work\Trennblatt.pdf"))
         Bin = Lokal(Ordner & "bin\")
-        Dim quelle As String = Wurzel() & If(teil = "002", "002_EDKB14/src/bin/Debug/net48/", "001_EDKB14WS/src/bin/Debug/net48/")
+        Dim quelle As String = Wurzel() & If(teil = "002", "EDKB14/src/bin/Debug/net48/", "EDKB14WS/src/bin/Debug/net48/")
         For Each datei As String In Directory.GetFiles(quelle)
             File.Copy(datei, Bin & Path.GetFileName(datei))
         Next
